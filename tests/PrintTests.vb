@@ -1,6 +1,3 @@
-Imports System.Drawing.Printing
-Imports System.IO
-
 Public Class PrintTests
 
     Private Shared Function PrintIDs(ByVal window As ShellWindow) As List(Of String)

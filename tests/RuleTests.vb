@@ -1,5 +1,3 @@
-Imports System.ComponentModel
-Imports System.Reflection
 Imports Microsoft.Practices.EnterpriseLibrary.Validation
 Imports TALMEBEX.EmPrep.Interface.BusinessEntities
 Imports TALMEBEX.Infrastructure.Control

@@ -1,7 +1,6 @@
 ' Stand-in for Microsoft.Practices.EnterpriseLibrary.Validation, which NuGet refuses here. Only
 ' self-validation: Validate runs each method of the target marked SelfValidation, which adds its
 ' broken rules to the results.
-Imports System.Reflection
 Imports Microsoft.Practices.EnterpriseLibrary.Validation.Validators
 
 Namespace Microsoft.Practices.EnterpriseLibrary.Validation
