@@ -42,19 +42,21 @@ Public Class LookupServices
     End Function
 
     Public Function GetExecutePermissionLevel(ByVal unitName As String) As Level Implements ISecurityService.GetExecutePermissionLevel
-        If Unit(unitName) Is Nothing Then Return Level.None
-        Return CType([Enum].Parse(GetType(Level), Unit(unitName).@level), Level)
+        Dim rights As XElement = Unit(unitName)
+        If rights Is Nothing Then Return Level.None
+        Return CType([Enum].Parse(GetType(Level), rights.@level), Level)
     End Function
 
     Public Function GetUnitPermission(ByVal unitName As String, ByVal localAgencyId As Guid, ByVal clinicId As Guid) As IUnitAccess Implements ISecurityService.GetUnitPermission
-        Return New UnitAccess(Unit(unitName) IsNot Nothing AndAlso Unit(unitName).<execute>.Any(Function(x) New Guid(x.@la) = localAgencyId AndAlso New Guid(x.@clinic) = clinicId))
+        Dim rights As XElement = Unit(unitName)
+        Return New UnitAccess(rights IsNot Nothing AndAlso rights.<execute>.Any(Function(x) New Guid(x.@la) = localAgencyId AndAlso New Guid(x.@clinic) = clinicId))
     End Function
 
     Public Function GetMyClinics(ByVal refresh As Boolean) As ClientList(Of cClinicList) Implements ILocalAgencyService.GetMyClinics
-        Return ToClientList(_data.<agency>.<clinic>.Select(Function(c) New cClinicList With {
-            .ID = New Guid(c.@id), .LA_ID = New Guid(c.Parent.@id),
-            .AgencyFFID_ClinicFFID = c.Parent.@ffid & "-" & c.@ffid,
-            .AgencyFFID_ClinicFFID_ClinicName = c.Parent.@ffid & "-" & c.@ffid & " " & c.@name}))
+        Return ToClientList(_data.<agency>.<clinic>.Select(Function(c)
+                                                               Dim ffid As String = c.Parent.@ffid & "-" & c.@ffid
+                                                               Return New cClinicList With {.ID = New Guid(c.@id), .LA_ID = New Guid(c.Parent.@id), .AgencyFFID_ClinicFFID = ffid, .AgencyFFID_ClinicFFID_ClinicName = ffid & " " & c.@name}
+                                                           End Function))
     End Function
 
     Public Function GetClinic(ByVal localAgencyId As Guid, ByVal clinicId As Guid) As cClinicList Implements ILocalAgencyService.GetClinic
