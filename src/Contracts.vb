@@ -133,7 +133,7 @@ Namespace Global.TALMEBEX.ForwardFacingIDController.Interface.Services
         ''' <summary>
         ''' Reserves count consecutive FI numbers and gives the first; 0 when too few are left.
         ''' </summary>
-        Function GetFINumber(ByVal count As Byte) As Integer
+        Function GetFINumber(ByVal count As Integer) As Integer
     End Interface
 End Namespace
 

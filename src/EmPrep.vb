@@ -315,6 +315,7 @@ Public Class EmPrep
         'If there are no Local Agencies, the following code is not executed
         If _dataBind AndAlso cboLocalAgency.SelectedValue IsNot Nothing Then
             selClinic = CType(cboLocalAgency.SelectedItem, cClinicList)
+            _currCln_ID = selClinic.ID
             ' Rights are looked up per view, local agency and clinic, so changing the clinic can
             ' change what the user may do.
             ua = _presenter.GetAccess(ViewName, selClinic.LA_ID, selClinic.ID)
@@ -638,7 +639,7 @@ Public Class EmPrep
 
         'Print date.
         yVal += 1
-        g.DrawString(Date.UtcNow.ToString("MM/dd/yyyy"), fntRegular, pbrush, dblMarginLeft, yVal)
+        g.DrawString(Date.Now.ToString("MM/dd/yyyy"), fntRegular, pbrush, dblMarginLeft, yVal)
 
         'Print Local Agency name.
         yVal += 2 * fntRegular.GetHeight(e.Graphics)
@@ -772,6 +773,10 @@ Public Class EmPrep
             e.HasMorePages = False
         End If
         '---END--- code added for SIR #1715 of 209 ---06/20/2007--------------
+        fntRegular.Dispose()
+        fntBold.Dispose()
+        fntHead.Dispose()
+        p.Dispose()
         g = Nothing
 
     End Sub
@@ -810,10 +815,9 @@ Public Class EmPrep
 
 
         'Generate Manual FIs for the participant.
-        Dim _fisets As Byte = CType(CurrentEMPrep.FICount, Byte)
+        Dim _fisets As Short = CType(CurrentEMPrep.FICount, Short)
         fiqty = _presenter.GetTotalFICount(CInt(CurrentEMPrep.FICount))
-        ' CType to Byte throws OverflowException when the total FI count exceeds 255.
-        fi_nr = _presenter.GetFirstFINr(CType(fiqty, Byte))
+        fi_nr = _presenter.GetFirstFINr(fiqty)
 
         ' Nothing for an Integer is 0, so a first FI number of 0 is taken to mean none are
         ' available.

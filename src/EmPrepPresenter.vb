@@ -641,9 +641,9 @@ Public Class EmPrepPresenter
 	End Function
 
 	''' <summary>
-	''' The count is a Byte, so a single reservation covers 0 to 255 numbers.
+	''' Reserves the whole count in one block and gives its first number.
 	''' </summary>
-	Public Function GetFirstFINr(ByVal totFICount As Byte) As Integer
+	Public Function GetFirstFINr(ByVal totFICount As Integer) As Integer
 		Dim firstNr As Integer = 0
 		_fiNr = _ffIDService.GetFINumber(totFICount)
 		firstNr = _fiNr 'Will bring the first number in the "block" of reserved FINrs
@@ -777,10 +777,10 @@ Public Class EmPrepPresenter
 			For idx As Integer = 0 To _emPrepEntity.cFIList.Count - 1
 				_emPrepEntity.cFIDeletedList.Add(CType(_emPrepEntity.cFIList(idx), BusEntity.cFI))
 			Next
+			'Update Database and Local data
+			ClearGeneratedData()
+			SaveAndUpdate()
 		End If
-		'Update Database and Local data
-		ClearGeneratedData()
-		SaveAndUpdate()
 	End Sub
 
 	''' <summary>
@@ -806,7 +806,7 @@ Public Class EmPrepPresenter
 			Dim _errorService As IErrorMessageService = Me.WorkItem.Services.Get(Of IErrorMessageService)(True)
 			Dim _ErrorMessage As cErrorMessage
 			_ErrorMessage = _errorService.GetErrorMessage(succesMessage)
-			_ErrorMessage.PublicErrorDc = String.Format(_ErrorMessage.PublicErrorDc)
+			_ErrorMessage.PublicErrorDc = String.Format(_ErrorMessage.PublicErrorDc, succesMessage)
 			MessageBox.Show(_ErrorMessage.PublicErrorDc, "Print Manual FIs", MessageBoxButtons.OK, MessageBoxIcon.Error)
 		End If
 		Return isPrinted

@@ -50,24 +50,29 @@ Public Class PrintTests
         window.Close()
     End Sub
 
-    Private Shared Function PrintFIs(ByVal window As ShellWindow) As List(Of String)
+    Private Shared Function PrintFIs(ByVal window As ShellWindow, Optional ByVal sets As Integer = 2) As List(Of String)
         Dim view = window.View
         Choose(view.cboParticipantProfile, 0)
-        view.txtNumberFISets.Text = "2"
+        view.txtNumberFISets.Text = sets.ToString()
         Choose(view.cboModelFoodPackage, 1)
         Return Answering(AddressOf view.btnPrintFI.PerformClick)
     End Function
 
-    <Fact>
-    Public Sub PrintingFIsSavesAndPrintsACheckPerFI()
+    ''' <summary>
+    ''' 300 sets of a model with 3 FIs: more sets and more FIs than a Byte holds.
+    ''' </summary>
+    <Theory>
+    <InlineData(2)>
+    <InlineData(300)>
+    Public Sub PrintingFIsSavesAndPrintsACheckPerFI(ByVal sets As Integer)
         Dim folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
         Environment.SetEnvironmentVariable("EMPREP_CHECK_FOLDER", folder)
-        Dim window As ShellWindow = Open()
-        Assert.Equal({"Printed 2 set(s) of Manual FI successfully."}, PrintFIs(window))
+        Dim window As ShellWindow = Open(Sub(data) data.<fiNumbers>.@last = "100999")
+        Assert.Equal({"Printed " & sets & " set(s) of Manual FI successfully."}, PrintFIs(window, sets))
         Dim saved = window.Server.SavedFIs.Values
-        Assert.Equal(Enumerable.Range(100000, 6).Select(Function(n) n.ToString()), saved.Select(Function(fi) fi.FI_Nr).OrderBy(Function(n) n))
+        Assert.Equal(Enumerable.Range(100000, 3 * sets).Select(Function(n) n.ToString()), saved.Select(Function(fi) fi.FI_Nr).OrderBy(Function(n) n))
         Assert.All(saved, Sub(fi) Assert.Single(fi.cMFIGroupingList))
-        Assert.Equal(6, Directory.GetFiles(folder).Length)
+        Assert.Equal(3 * sets, Directory.GetFiles(folder).Length)
         Assert.Equal({"Check 100000", "Agency/Clinic 01-001", "1 Cereal, 36 oz", "1 Eggs, 1 dozen", "2 Milk, whole, 1 gallon"}, File.ReadAllLines(Path.Combine(folder, "check-100000.txt")))
         window.Close()
     End Sub

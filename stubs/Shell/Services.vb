@@ -159,7 +159,7 @@ Public Class SystemAdminServer
     ''' <summary>
     ''' 0 when the numbers left cannot hold the count.
     ''' </summary>
-    Public Function GetFINumber(ByVal count As Byte) As Integer Implements IForwardFacingIDService.GetFINumber
+    Public Function GetFINumber(ByVal count As Integer) As Integer Implements IForwardFacingIDService.GetFINumber
         Dim numbers As XElement = _data.<fiNumbers>.First()
         If CInt(numbers.@next) + count - 1 > CInt(numbers.@last) Then Return 0
         Return Reserve(numbers, count)
