@@ -2,7 +2,7 @@ Imports TALMEBEX.Infrastructure.Interface
 Imports System.Drawing.Printing
 Imports TALMEBEX.Infrastructure.Control
 Imports TALMEBEX.EmPrep.Interface.BusinessEntities
-Imports TALMEBEX.ErrorMessageControllers.Interface.BusinessEntities
+Imports TALMEBEX.ErrorMessageController.Interface.BusinessEntities
 Imports TALMEBEX.LAClinicCountiesController.Interface.BusinessEntities
 Imports TALMEBEX.CodeController.Interface.BusinessEntities
 Imports TALMEBEX.FoodRuleController.Interface.BusinessEntities
