@@ -592,7 +592,7 @@ Public Class EmPrepPresenter
 	''' <summary>
 	''' Returns an empty string for an unknown container. The container list is loaded once.
 	''' </summary>
-	Public Function GetItemDesctirpion(ByVal PconID As Guid) As String
+	Public Function GetItemDescription(ByVal PconID As Guid) As String
 		Dim pConDesc As String = String.Empty
 		Dim PconItem As cProdContainerReadOnly = Nothing
 		Dim itemlookup As New Hashtable()
@@ -734,7 +734,7 @@ Public Class EmPrepPresenter
 						check.Number = reportFI.FI_Nr
 						'Generate the LineItems per check
 						For Each itemContent As BusEntity.cSFIContents In sFI.cSFIContentsList
-							Dim check_LineItem As New PrintCheckController.Interface.BusinessEntities.cPrintedCheckLineItem(CInt(itemContent.ItemQt), GetItemDesctirpion(itemContent.PCon_ID))
+							Dim check_LineItem As New PrintCheckController.Interface.BusinessEntities.cPrintedCheckLineItem(CInt(itemContent.ItemQt), GetItemDescription(itemContent.PCon_ID))
 							check.LineItems.Add(check_LineItem)
 						Next
 						' Line items are sorted by description, whatever order the dataset rows
