@@ -799,14 +799,14 @@ Public Class EmPrepPresenter
 	Public Function PrintFIs() As Boolean
 
 		Dim isPrinted As Boolean = False
-		Dim succesMessage As Integer = _printCheckService.PrintManualChecks(AllChecks)
-		If succesMessage = 0 Then
+		Dim resultCode As Integer = _printCheckService.PrintManualChecks(AllChecks)
+		If resultCode = 0 Then
 			isPrinted = True
 		Else
 			Dim _errorService As IErrorMessageService = Me.WorkItem.Services.Get(Of IErrorMessageService)(True)
 			Dim _ErrorMessage As cErrorMessage
-			_ErrorMessage = _errorService.GetErrorMessage(succesMessage)
-			_ErrorMessage.PublicErrorDc = String.Format(_ErrorMessage.PublicErrorDc, succesMessage)
+			_ErrorMessage = _errorService.GetErrorMessage(resultCode)
+			_ErrorMessage.PublicErrorDc = String.Format(_ErrorMessage.PublicErrorDc, resultCode)
 			MessageBox.Show(_ErrorMessage.PublicErrorDc, "Print Manual FIs", MessageBoxButtons.OK, MessageBoxIcon.Error)
 		End If
 		Return isPrinted
