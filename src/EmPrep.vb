@@ -334,7 +334,7 @@ Public Class EmPrep
     Public Function TotalPages() As Integer
         Dim dblPageTot As Double
 
-        dblPageTot = Convert.ToDouble(Convert.ToDecimal(CurrentEMPrep.IDCount))
+        dblPageTot = Convert.ToDouble(CurrentEMPrep.IDCount)
         Dim PageCount As Integer
 
         ' Twenty IDs fit on a page, so the count is rounded up. 45 IDs give 2 full pages plus a
@@ -710,12 +710,12 @@ Public Class EmPrep
         g.PageUnit = GraphicsUnit.Point
 
         'Draw marginals
-        g.DrawString("Indicate when Assigned", fntBold, pbrush, CType((dblMarginLeft + 0.05) * 72, Single), CType(yVal * 72, Single) + 3)
-        g.DrawString(DirectCast(cboIDType.SelectedItem, cCode).LongDc.Trim() & " ID", fntBold, pbrush, CType((dblMarginLeft + 2.55) * 72, Single), CType(yVal * 72, Single) + 3)
+        g.DrawString("Indicate when Assigned", fntBold, pbrush, CType((dblMarginLeft + 0.05) * 72, Single), yVal * 72 + 3)
+        g.DrawString(DirectCast(cboIDType.SelectedItem, cCode).LongDc.Trim() & " ID", fntBold, pbrush, CType((dblMarginLeft + 2.55) * 72, Single), yVal * 72 + 3)
 
         'Draw rectangles
-        rec.X = CType(dblMarginLeft * 72, Single)
-        rec.Y = CType(yVal * 72, Single)
+        rec.X = CType(dblMarginLeft * 72, Integer)
+        rec.Y = CType(yVal * 72, Integer)
         rec.Width = 180
         rec.Height = 18
         g.DrawRectangle(p, rec)
@@ -741,8 +741,8 @@ Public Class EmPrep
         While (intCurr < intPage)
 
             'Draw rectangles.
-            rec.X = CType(dblMarginLeft * 72, Single)
-            rec.Y = CType(yVal * 72, Single)
+            rec.X = CType(dblMarginLeft * 72, Integer)
+            rec.Y = CType(yVal * 72, Integer)
             rec.Width = 180
             rec.Height = 18
             g.DrawRectangle(p, rec)
@@ -751,7 +751,7 @@ Public Class EmPrep
             g.DrawRectangle(p, rec)
 
             'Print Reserved ID Number
-            g.DrawString(NextID(intCurr).ToString, fntRegular, pbrush, CType((dblMarginLeft + 2.55) * 72, Single), CType(yVal * 72, Single) + 3)
+            g.DrawString(NextID(intCurr).ToString, fntRegular, pbrush, CType((dblMarginLeft + 2.55) * 72, Single), yVal * 72 + 3)
             yVal = CType(yVal + 0.25, Single)
 
             intCurr = intCurr + 1
@@ -764,7 +764,7 @@ Public Class EmPrep
         ' Incremented before drawing, so the printed number is one-based. The HasMorePages test
         ' below compares this number to the total.
         _currentPage += 1
-        g.DrawString("Page " & _currentPage.ToString & " of " & TotalPages().ToString(), fntRegular, pbrush, CType(dblMarginLeft + 5.5, Single), CType(dblDownThere, Single))
+        g.DrawString("Page " & _currentPage.ToString & " of " & TotalPages().ToString(), fntRegular, pbrush, CType(dblMarginLeft + 5.5, Single), dblDownThere)
 
         '---BEGIN--- code added for SIR #1715 of 209 ---06/20/2007------------
         If _currentPage < TotalPages() Then

@@ -316,7 +316,7 @@ Public Class EmPrepPresenter
 
 	Public Function ReserveIDs(ByVal cln_ID As Guid, ByVal IDType As String, ByVal IDCnt As Short) As Integer
 		'Service call to reserve IDs
-		Dim IDnr As Integer = _systemAdminCSService.GetClinicRosterIds(IDType, cln_ID, CType(IDCnt, Integer))
+		Dim IDnr As Integer = _systemAdminCSService.GetClinicRosterIds(IDType, cln_ID, IDCnt)
 		Return IDnr
 	End Function
 
@@ -414,7 +414,7 @@ Public Class EmPrepPresenter
 	Public ReadOnly Property HeaderImage() As Image
 		Get
 			Dim ms As New MemoryStream(_headerImage.OutputImage)
-			Return image.FromStream(ms)
+			Return Image.FromStream(ms)
 		End Get
 	End Property
 
@@ -422,7 +422,7 @@ Public Class EmPrepPresenter
 
 		Get
 			Dim ms As New MemoryStream(_footerImage.OutputImage)
-			Return image.FromStream(ms)
+			Return Image.FromStream(ms)
 		End Get
 
 	End Property
@@ -479,7 +479,7 @@ Public Class EmPrepPresenter
 		If _curClinic IsNot Nothing Then clinicName = _curClinic.Name
 
 		' "NA" replaces both a missing clinic and a blank name.
-		If clinicName.Trim().ToString() = String.Empty Then clinicName = "NA"
+		If clinicName.Trim() = String.Empty Then clinicName = "NA"
 		Return clinicName
 	End Function
 
@@ -559,13 +559,13 @@ Public Class EmPrepPresenter
 		Dim _curClinic As BusEntity.cClinic = CurrentClinic(cid)
 		If Not _curClinic Is Nothing Then
 			If Not String.IsNullOrEmpty(_curClinic.PhoneAreaCode) Then
-				clncPhone = "(" & _curClinic.PhoneAreaCode.ToString() & ") "
+				clncPhone = "(" & _curClinic.PhoneAreaCode & ") "
 			End If
 			If Not String.IsNullOrEmpty(_curClinic.PhoneNr) Then
-				clncPhone = clncPhone & _curClinic.PhoneNr.ToString().Substring(0, 3) & "-" & _curClinic.PhoneNr.ToString().Substring(3, 4)
+				clncPhone = clncPhone & _curClinic.PhoneNr.Substring(0, 3) & "-" & _curClinic.PhoneNr.Substring(3, 4)
 			End If
 		End If
-		If clncPhone.Trim().ToString() = String.Empty Then clncPhone = "NA"
+		If clncPhone.Trim() = String.Empty Then clncPhone = "NA"
 		Return clncPhone
 	End Function
 
@@ -584,7 +584,7 @@ Public Class EmPrepPresenter
 		If clncItem IsNot Nothing Then
 			clncLongName = clncItem.AgencyFFID_ClinicFFID
 		End If
-		If clncLongName.Trim().ToString() = String.Empty Then clncLongName = "NA"
+		If clncLongName.Trim() = String.Empty Then clncLongName = "NA"
 
 		Return clncLongName
 	End Function
@@ -734,7 +734,7 @@ Public Class EmPrepPresenter
 						check.Number = reportFI.FI_Nr
 						'Generate the LineItems per check
 						For Each itemContent As BusEntity.cSFIContents In sFI.cSFIContentsList
-							Dim check_LineItem As New PrintCheckController.Interface.BusinessEntities.cPrintedCheckLineItem(CInt(itemContent.ItemQt), GetItemDescription(itemContent.PCon_ID))
+							Dim check_LineItem As New PrintCheckController.Interface.BusinessEntities.cPrintedCheckLineItem(itemContent.ItemQt, GetItemDescription(itemContent.PCon_ID))
 							check.LineItems.Add(check_LineItem)
 						Next
 						' Line items are sorted by description, whatever order the dataset rows
@@ -775,7 +775,7 @@ Public Class EmPrepPresenter
 				_emPrepEntity.cFIList(idx).cMFIGroupingDeletedList.Add(grouping)
 			Next
 			For idx As Integer = 0 To _emPrepEntity.cFIList.Count - 1
-				_emPrepEntity.cFIDeletedList.Add(CType(_emPrepEntity.cFIList(idx), BusEntity.cFI))
+				_emPrepEntity.cFIDeletedList.Add(_emPrepEntity.cFIList(idx))
 			Next
 			'Update Database and Local data
 			ClearGeneratedData()
