@@ -427,8 +427,7 @@ Public Class EmPrep
         ' refreshed, so their state follows it.
         If _dataBind Then
             If bsEmPrep.Current IsNot Nothing Then
-                Dim ok As Boolean
-                ok = _presenter.Validate(DirectCast(bsEmPrep.Current, cEmPrep))
+                _presenter.Validate(DirectCast(bsEmPrep.Current, cEmPrep))
             End If
             SetButtons()
         End If
@@ -815,7 +814,6 @@ Public Class EmPrep
 
 
         'Generate Manual FIs for the participant.
-        Dim _fisets As Short = CType(CurrentEMPrep.FICount, Short)
         fiqty = _presenter.GetTotalFICount(CInt(CurrentEMPrep.FICount))
         fi_nr = _presenter.GetFirstFINr(fiqty)
 
@@ -836,8 +834,7 @@ Public Class EmPrep
             ok = True
             While (ok)
                 If _presenter.PrintFIs() Then
-                    Dim tmp As String = "Printed " & CurrentEMPrep.FICount.ToString & " set(s) of Manual FI successfully."
-                    MessageBox.Show(tmp, _
+                    MessageBox.Show("Printed " & CurrentEMPrep.FICount.ToString & " set(s) of Manual FI successfully.", _
                                     "Manual FI", _
                                     MessageBoxButtons.OK)
                     ok = False

@@ -218,9 +218,7 @@ Public Class EmPrepPresenter
 	''' </summary>
 	Private ReadOnly Property GetUserID() As Guid
 		Get
-			Dim guidEmpty As Guid = Guid.Empty
-
-			If guidEmpty.Equals(_loggedInUserID) Then
+			If Guid.Empty.Equals(_loggedInUserID) Then
 				Dim oLoginService As ILoginService = New TALMEBEX.LoginController.Services.LoginService()
 				_loggedInUserID = oLoginService.GetStfpID()
 			End If
@@ -316,21 +314,18 @@ Public Class EmPrepPresenter
 
 	Public Function ReserveIDs(ByVal cln_ID As Guid, ByVal IDType As String, ByVal IDCnt As Short) As Integer
 		'Service call to reserve IDs
-		Dim IDnr As Integer = _systemAdminCSService.GetClinicRosterIds(IDType, cln_ID, IDCnt)
-		Return IDnr
+		Return _systemAdminCSService.GetClinicRosterIds(IDType, cln_ID, IDCnt)
 	End Function
 
 	Public Function PartProList() As ClientList(Of cCode)
-		Dim PartProdTypeList As ClientList(Of cCode) = _codeService.GetCodeList(List.PartProdTypes, True).cCodeList
-		Return PartProdTypeList
+		Return _codeService.GetCodeList(List.PartProdTypes, True).cCodeList
 	End Function
 
 	''' <summary>
 	''' The code is trimmed because codes can be padded to four characters, as in "FAM ".
 	''' </summary>
 	Public Function ModelRXList(ByVal ParticipantTypeCd As String) As ClientList(Of cMRxReadOnly)
-		Dim MRxList As ClientList(Of cMRxReadOnly) = Nothing
-		MRxList = _foodRuleService.GetModelRxsForParticipantType(ParticipantTypeCd.Trim(), True, True)
+		Dim MRxList As ClientList(Of cMRxReadOnly) = _foodRuleService.GetModelRxsForParticipantType(ParticipantTypeCd.Trim(), True, True)
 		'6153
 		MRxList.SortList("Name", ListSortDirection.Ascending)
 		Return MRxList
@@ -625,7 +620,6 @@ Public Class EmPrepPresenter
 	''' packages give 12.
 	''' </summary>
 	Public Function GetTotalFICount(ByVal totPackages As Integer) As Integer
-		Dim totFI As Integer = 0
 		Dim totFICount As Integer = 0
 		If Not _emPrepEntity Is Nothing Then
 			For Each staterx As BusEntity.cStateRx In _emPrepEntity.cStateRxList
@@ -636,18 +630,15 @@ Public Class EmPrepPresenter
 				Next
 			Next
 		End If
-		totFI = totPackages * totFICount
-		Return totFI
+		Return totPackages * totFICount
 	End Function
 
 	''' <summary>
 	''' Reserves the whole count in one block and gives its first number.
 	''' </summary>
 	Public Function GetFirstFINr(ByVal totFICount As Integer) As Integer
-		Dim firstNr As Integer = 0
 		_fiNr = _ffIDService.GetFINumber(totFICount)
-		firstNr = _fiNr 'Will bring the first number in the "block" of reserved FINrs
-		Return firstNr
+		Return _fiNr 'Will bring the first number in the "block" of reserved FINrs
 	End Function
 
 	''' <summary>
@@ -754,13 +745,11 @@ Public Class EmPrepPresenter
 	''' AllChecks is not rebuilt here.
 	''' </summary>
 	Public Sub SaveAndUpdate()
-		Dim _updateData As BusEntity.cEmergencyPrepDataSetEntity
 		Dim dbResponse As TALMEBEX.Services.SystemAdministration.BusinessObjects.EmergencyPrepDataSetEntity = _systemAdminCSService.SaveEmergencyPrep(_translator.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.EmergencyPrepDataSetEntity)(_emPrepEntity))
 
 		' Service messages are emptied before translating back.
 		dbResponse.ServiceMessages = (New List(Of String)()).ToArray()
-		_updateData = _translator.Translate(Of BusEntity.cEmergencyPrepDataSetEntity)(dbResponse)
-		_emPrepEntity = _updateData
+		_emPrepEntity = _translator.Translate(Of BusEntity.cEmergencyPrepDataSetEntity)(dbResponse)
 	End Sub
 
 	''' <summary>
